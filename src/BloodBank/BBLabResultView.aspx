@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="BBLabResultView.aspx.vb"
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="BBLabResultView.aspx.vb"
     Inherits="BloodBank_BBLabResultView" %>
 
 <html>
@@ -6,12 +6,60 @@
     <title>Lab Result View</title>
     <link href="../bootstrap/css/PatientModule.css" rel="stylesheet" type="text/css" />
     <script src="../bootstrap/js/jquery.min.js" type="text/javascript"></script>
+    <script src="../bootstrap/js/jquery-ui.min.js" type="text/javascript"></script>
+    <link href="../bootstrap/css/jquery-ui.min.css" rel="stylesheet" type="text/css" />
     <script src="../bootstrap/js/bootstrap.min.js" type="text/javascript"></script>
     <link href="../bootstrap/css/bootstrap.min.css" rel="stylesheet" type="text/css" />
     <link href="../BloodBank/Screencss/Common.css" rel="stylesheet" type="text/css" />
     <link href="../bootstrap/css/font-awesome-4.4.0/css/font-awesome.min.css" rel="stylesheet" type="text/css" />
     <script type="text/javascript">
         var FrmPage = '<%= Request("FrmPage") %>';
+        var refreshed = false;
+        // On load and after each partial postback: wires the look-ups; from CS, lists the patient's bills once.
+        function pageLoad() {
+            LookUp('#txtDoctor', 'Doctor');
+            LookUp('#txtTestName', 'TestName');
+            if (FrmPage == 'CS' && $('#txtPtNo').val() != '' && $('#hdnptno').val() == '' && !refreshed) {
+                refreshed = true;
+                $('#btnrefresh').click();
+            }
+        }
+        function LookUp(box, type) {
+            $(box).off('input').on('input', function () {
+                $.ajax({ type: 'POST', url: 'BBLabResultView.aspx/LoadAjax', contentType: 'application/json; charset=utf-8', dataType: 'json',
+                    data: JSON.stringify({ paramData: { Type: type, sFilter: $(box).val()} }),
+                    success: function (answer) {
+                        var at = $(box).offset();
+                        $('#DivContent').html(answer.d).css({ left: at.left, top: at.top + $(box).outerHeight() }).toggle(answer.d != '');
+                    }
+                });
+            });
+        }
+        function InsertDoctor(name, code) {
+            $('#txtDoctor').val(name);
+            $('#HidDoctor').val(code);
+            $('#DivContent').hide();
+        }
+        function InsertTestName(desc, code) {
+            $('#txtTestName').val(desc);
+            $('#HidTestname').val(code);
+            $('#DivContent').hide();
+        }
+        function FrDate() {
+            $('#txtFromDate').datepicker({ dateFormat: 'dd/mm/yy' });
+        }
+        function ToDate() {
+            $('#txtToDate').datepicker({ dateFormat: 'dd/mm/yy' });
+        }
+        function ShowError(title, message) {
+            alert(title + ': ' + message);
+        }
+        function DisplayDetails(cell) {
+            $(cell).closest('tr').find('.btnView').click();
+        }
+        function PrintPreview(url) {
+            $('#PrintFrameForEntryPage').attr('src', url).show();
+        }
     </script>
 </head>
 <body id="MasterBody" onload="pageLoad()">
@@ -177,14 +225,14 @@
                                             <td style="width: 14%;" onclick="DisplayDetails(this);">
                                                 <%# Container.DataItem("pt_no") %>
                                             </td>
-                                            <td style="width: 14%; white-space: initial;" onclick="DisplayDetails(this);" title='<%# Container.DataItem("PTC_NAME") %>'>
+                                            <td runat="server" style="width: 14%; white-space: initial;" onclick="DisplayDetails(this);" title='<%# Container.DataItem("PTC_NAME") %>'>
                                                 <div class="Trimchar">
                                                     <%# Container.DataItem("PTC_NAME") %></div>
                                             </td>
                                             <td style="width: 14%;" onclick="DisplayDetails(this);">
                                                 <%# Container.DataItem("agegender") %>
                                             </td>
-                                            <td style="width: 10%; white-space: initial;" onclick="DisplayDetails(this);" title='<%# Container.DataItem("DOC_NAME") %>'>
+                                            <td runat="server" style="width: 10%; white-space: initial;" onclick="DisplayDetails(this);" title='<%# Container.DataItem("DOC_NAME") %>'>
                                                 <div class="Trimchar">
                                                     <%# Container.DataItem("DOC_NAME") %></div>
                                             </td>
@@ -200,7 +248,7 @@
                                             <td style="width: 6%;" onclick="DisplayDetails(this);">
                                                 <%# Container.DataItem("BillCategory") %>
                                             </td>
-                                            <td style="width: 10%;" onclick="DisplayDetails(this);" title='<%# Container.DataItem("PKC_DESC") %>'>
+                                            <td runat="server" style="width: 10%;" onclick="DisplayDetails(this);" title='<%# Container.DataItem("PKC_DESC") %>'>
                                                 <div class="Trimchar">
                                                     <%# Container.DataItem("PKC_DESC") %></div>
                                                 <input id="hidBillDate" type="hidden" runat="server" value='<%# CDate(Container.DataItem("bmd_date")).ToString("dd/MM/yyyy hh:mm:ss tt", System.Globalization.CultureInfo.InvariantCulture) %>' />

@@ -1,0 +1,5 @@
+Namespace Cylaza.Mediware.CAS.Domain
+    ' The page only creates it.
+    Public Class InsuranceBLL
+    End Class
+End Namespace

@@ -1,0 +1,1 @@
+<%@ Application Language="VB" Inherits="ASP.global_asax" ClassName="SiteApplication" %>
