@@ -10,7 +10,7 @@ Namespace Cylaza.Mediware.CAS.Domain
         ' A session that the sign-in has not filled gets HTTP 401 and no page.
         Public Sub CheckSession()
             Dim context As HttpContext = HttpContext.Current
-            If context.Session Is Nothing OrElse context.Session("UserCode") Is Nothing Then
+            If context.Session("UserCode") Is Nothing Then
                 context.Response.StatusCode = 401
                 context.Response.End()
             End If
