@@ -82,7 +82,7 @@ Partial Public Class BloodBank_BBLabResultView
                     strBuilder.AppendLine("<Ul>")
                 End If
                 For Each row As DataRow In datatable.Rows
-                    strBuilder.AppendLine("<li><a href=""javascript:InsertCompany('" + row.Item("CUC_NAME").ToString() + "','" & row.Item("CU_CODE") & "');"">" & System.Text.RegularExpressions.Regex.Replace(row.Item("CUC_NAME").ToString(), paramData.Item("sFilter").Replace(".", "\."), "<span style='color:red'>" & paramData.Item("sFilter").ToString() & "</span>",
+                    strBuilder.AppendLine("<li><a href=""javascript:InsertCompany('" + row.Item("CUC_NAME").ToString().Replace("'", "\'") + "','" & row.Item("CU_CODE") & "');"">" & System.Text.RegularExpressions.Regex.Replace(row.Item("CUC_NAME").ToString(), System.Text.RegularExpressions.Regex.Escape(paramData.Item("sFilter")), "<span style='color:red'>" & System.Web.HttpUtility.HtmlEncode(paramData.Item("sFilter").ToString()) & "</span>",
               System.Text.RegularExpressions.RegexOptions.IgnoreCase) & "</a></li>")
                 Next
                 If datatable.Rows.Count > 0 Then
@@ -94,7 +94,7 @@ Partial Public Class BloodBank_BBLabResultView
                     strBuilder.AppendLine("<Ul>")
                 End If
                 For Each row As DataRow In datatable.Rows
-                    strBuilder.AppendLine("<li><a href=""javascript:InsertInsurance('" + row.Item("InsuranceName").ToString() + "','" & row.Item("InsuranceCode") & "');"">" & System.Text.RegularExpressions.Regex.Replace(row.Item("InsuranceName").ToString(), paramData.Item("sFilter").Replace(".", "\."), "<span style='color:red'>" & paramData.Item("sFilter").ToString() & "</span>",
+                    strBuilder.AppendLine("<li><a href=""javascript:InsertInsurance('" + row.Item("InsuranceName").ToString().Replace("'", "\'") + "','" & row.Item("InsuranceCode") & "');"">" & System.Text.RegularExpressions.Regex.Replace(row.Item("InsuranceName").ToString(), System.Text.RegularExpressions.Regex.Escape(paramData.Item("sFilter")), "<span style='color:red'>" & System.Web.HttpUtility.HtmlEncode(paramData.Item("sFilter").ToString()) & "</span>",
               System.Text.RegularExpressions.RegexOptions.IgnoreCase) & "</a></li>")
                 Next
                 If datatable.Rows.Count > 0 Then
@@ -109,7 +109,7 @@ Partial Public Class BloodBank_BBLabResultView
                     strBuilder.AppendLine("<Ul>")
                 End If
                 For Each row As DataRow In datatable.Rows
-                    strBuilder.AppendLine("<li><a href=""javascript:InsertDoctor('" + row.Item("DocName").ToString() + "','" & row.Item("DoCode") & "');"">" & System.Text.RegularExpressions.Regex.Replace(row.Item("DocName").ToString(), paramData.Item("sFilter").Replace(".", "\."), "<span style='color:red'>" & paramData.Item("sFilter").ToString() & "</span>",
+                    strBuilder.AppendLine("<li><a href=""javascript:InsertDoctor('" + row.Item("DocName").ToString().Replace("'", "\'") + "','" & row.Item("DoCode") & "');"">" & System.Text.RegularExpressions.Regex.Replace(row.Item("DocName").ToString(), System.Text.RegularExpressions.Regex.Escape(paramData.Item("sFilter")), "<span style='color:red'>" & System.Web.HttpUtility.HtmlEncode(paramData.Item("sFilter").ToString()) & "</span>",
               System.Text.RegularExpressions.RegexOptions.IgnoreCase) & "</a></li>")
                 Next
                 If datatable.Rows.Count > 0 Then
@@ -122,14 +122,14 @@ Partial Public Class BloodBank_BBLabResultView
                     strBuilder.AppendLine("<Ul>")
                 End If
                 For Each row As DataRow In datatable.Rows
-                    strBuilder.AppendLine("<li><a href=""javascript:InsertTestName('" + row.Item("PDC_DESC").ToString() + "','" & row.Item("pd_code") & "');"">" & System.Text.RegularExpressions.Regex.Replace(row.Item("PDC_DESC").ToString(), paramData.Item("sFilter").Replace(".", "\."), "<span style='color:red'>" & paramData.Item("sFilter").ToString() & "</span>",
+                    strBuilder.AppendLine("<li><a href=""javascript:InsertTestName('" + row.Item("PDC_DESC").ToString().Replace("'", "\'") + "','" & row.Item("pd_code") & "');"">" & System.Text.RegularExpressions.Regex.Replace(row.Item("PDC_DESC").ToString(), System.Text.RegularExpressions.Regex.Escape(paramData.Item("sFilter")), "<span style='color:red'>" & System.Web.HttpUtility.HtmlEncode(paramData.Item("sFilter").ToString()) & "</span>",
               System.Text.RegularExpressions.RegexOptions.IgnoreCase) & "</a></li>")
                 Next
                 If datatable.Rows.Count > 0 Then
                     strBuilder.AppendLine("</Ul>")
                 Else
                     strBuilder.AppendLine("<Ul>")
-                    strBuilder.AppendLine("<li><a>" & "<span style='color:red'>No Data Found</span>" & "</a><li>")
+                    strBuilder.AppendLine("<li><a>" & "<span style='color:red'>No Data Found</span>" & "</a></li>")
                     strBuilder.AppendLine("</Ul>")
                 End If
             End If
@@ -162,6 +162,7 @@ Partial Public Class BloodBank_BBLabResultView
                 Else
                     _genFn.RunScript(Me, "ShowError('Warning','Please enter from date ');", True)
                     txtFromDate.Focus()
+                    Exit Sub
                 End If
 
                 If txtToDate.Value.Trim.Length > 0 Then
@@ -171,6 +172,7 @@ Partial Public Class BloodBank_BBLabResultView
                 Else
                     _genFn.RunScript(Me, "ShowError('Warning','Please enter to date ');", True)
                     txtToDate.Focus()
+                    Exit Sub
                 End If
 
                 Select Case cmbSearch.Value.Trim

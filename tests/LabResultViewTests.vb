@@ -12,7 +12,7 @@ Public Class LabResultViewTests
         For Each right As String In {"ALLOW_TO_VIEW_HIDDEN_RESU", "ALLOW_TO_PRINT"}
             Browser.Execute("INSERT INTO Usermenu VALUES ('H1', 'U1', 'LR', 'S', ?)", right)
         Next
-        Browser.Execute("REPLACE INTO Docmast VALUES ('TD1', 'DR TEST ONE'), ('TD2', 'DR TEST TWO')")
+        Browser.Execute("REPLACE INTO Docmast VALUES ('TD1', 'DR TEST ONE'), ('TD2', 'DR TEST TWO'), ('TD3', 'DR SMITH & JONES')")
         Browser.Execute("REPLACE INTO Procmast VALUES ('TCBC', 'TEST PANEL', 'N', 'HAEMATOLOGY'), ('THB', 'HAEMO TEST', 'N', 'HAEMATOLOGY'), ('TWBC', 'WHITE TEST', 'N', 'HAEMATOLOGY')")
         Browser.Execute("REPLACE INTO Companymast VALUES ('TC1', 'TEST COMPANY')")
         Browser.Execute("REPLACE INTO Insurancemast VALUES ('TI1', 'TEST INSURANCE')")
@@ -138,6 +138,7 @@ Public Class LabResultViewTests
     <Fact>
     Public Sub LoadAjaxListsEachLookUp()
         Assert.Contains("InsertDoctor('DR TEST TWO','TD2');", browser.LoadAjax("Doctor", "test two"))
+        Assert.Contains("<span style='color:red'>&amp; jones</span>", browser.LoadAjax("Doctor", "& jones"))
         Assert.Contains("InsertTestName('HAEMO TEST','THB');", browser.LoadAjax("TestName", "haemo t"))
         Assert.Contains("InsertCompany('TEST COMPANY','TC1');", browser.LoadAjax("Company", "test comp"))
         Assert.Contains("InsertInsurance('TEST INSURANCE','TI1');", browser.LoadAjax("Insurence", "test ins"))
