@@ -29,16 +29,15 @@ Partial Public Class BloodBank_BBLabResultView
 
                 Dim labResultBLL As LabResultBLL = New LabResultBLL
                 Dim iNoOfDays As Integer = labResultBLL.GetLabBackdaysParameter(Session("HoCode"))
-                txtFromDate.Value = DateTime.Now.AddDays(-(iNoOfDays)).ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)
+                txtFromDate.Value = DateTime.Now.AddDays(-iNoOfDays).ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)
 
                 txtToDate.Value = DateTime.Now.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)
 
                 LoadRights()
-                hidHideResultRight.Value = Enumerable.Count(CType(Me.ViewState("Rights"), DataTable).Select("CMENU_UNIQUEID='" & "ALLOW_TO_VIEW_HIDDEN_RESU'"))
+                hidHideResultRight.Value = CType(Me.ViewState("Rights"), DataTable).Select("CMENU_UNIQUEID='ALLOW_TO_VIEW_HIDDEN_RESU'").Count()
 
             Catch ex As Exception
-                Dim objFun As GenFunction = New GenFunction
-                objFun.RunScript(Me, "ShowError('Error','Something wrong happened ');", True)
+                _genFn.RunScript(Me, "ShowError('Error','Something wrong happened ');", True)
             End Try
 
         End If
@@ -48,8 +47,6 @@ Partial Public Class BloodBank_BBLabResultView
     Private Sub LoadRights()
         Dim objMenu As MenuBLL = New MenuBLL
         Dim menudt As DataTable = New DataTable
-        Dim strBuilder As StringBuilder = New StringBuilder
-        Dim ErrorMsg = ""
         menudt = objMenu.GetUserMenuData(Session("HoCode"), Session("UserCode"), Session("UserName"), "LR", "S", "")
         ViewState("Rights") = menudt
     End Sub
@@ -67,12 +64,9 @@ Partial Public Class BloodBank_BBLabResultView
     <WebMethod()>
     Public Shared Function LoadAjax(ByVal paramData As Dictionary(Of String, String)) As String
         Dim objCompany As PAssessmentBLL = New PAssessmentBLL
-        Dim objInvestBLL As InvestigationBLL = New InvestigationBLL
-        Dim objInsurerBLL As InsuranceBLL = New InsuranceBLL
 
         Dim datatable As DataTable = New DataTable
         Dim strBuilder As StringBuilder = New StringBuilder
-        strBuilder.Append("")
 
         Try
             Dim strType As String = paramData.Item("Type")
@@ -153,7 +147,7 @@ Partial Public Class BloodBank_BBLabResultView
             If bmcSlno.Trim.Length > 0 Then
                 strCondition = " And Billmast.Bmc_Slno = '" & bmcSlno.Trim.Replace("'", "") & "'  "
                 frdate = DateTime.Now.Date.AddYears(-1)
-                todate = DateTime.Now.Date.AddYears(+1)
+                todate = DateTime.Now.Date.AddYears(1)
             Else
                 If txtFromDate.Value.Trim.Length > 0 Then
                     If Not _genFn.ConvertToDate(txtFromDate.Value.Trim, frdate, "dd/MM/yyyy") Then
@@ -276,12 +270,10 @@ Partial Public Class BloodBank_BBLabResultView
 
 
     Function NullCheckDate(ByVal myValue As Object) As String
-        Dim sAns = ""
         If IsDBNull(myValue) Then
             NullCheckDate = ""
         Else
-            sAns = CDate(myValue).ToString("dd/MM/yyyy hh:mm:ss tt", CultureInfo.InvariantCulture)
-            NullCheckDate = sAns
+            NullCheckDate = CDate(myValue).ToString("dd/MM/yyyy hh:mm:ss tt", CultureInfo.InvariantCulture)
         End If
 
     End Function
@@ -302,7 +294,7 @@ Partial Public Class BloodBank_BBLabResultView
             row.Style.Add("background-color", "rgba(255, 214, 139, 0.91)")
             row.Style.Add("font-weight", "bold")
             hidRowNUm.Value = e.Item.ItemIndex
-            CType(e.Item.FindControl("txtHosp"), Label).Focus()
+            e.Item.FindControl("txtHosp").Focus()
         End If
     End Sub
 
@@ -310,8 +302,7 @@ Partial Public Class BloodBank_BBLabResultView
         Try
             Dim objrsBLL As LabResultBLL = New LabResultBLL
             Dim dt As DataTable = New DataTable
-            Dim LbCode = objrsBLL.GetLabOutLet(Session("HoCode").ToString().Trim)
-            Session("LbCode") = LbCode
+            Session("LbCode") = objrsBLL.GetLabOutLet(Session("HoCode").ToString().Trim)
 
             dt = objrsBLL.GetTestStatusResultDetails(Session("HoCode"), BmcSlno, Session("LbCode"), "")
             If dt.Rows.Count > 0 Then
@@ -402,7 +393,7 @@ Partial Public Class BloodBank_BBLabResultView
                 If dt.Rows.Count > 0 Then
                     _genFn.RunScript(Me, "PrintPreview('" & url & "');", True)
                 End If
-                CType(RptTestStatusMainList.Items(CInt(Val(hidRowNUm.Value.Trim))).FindControl("txtHosp"), Label).Focus()
+                RptTestStatusMainList.Items(CInt(Val(hidRowNUm.Value.Trim))).FindControl("txtHosp").Focus()
             End If
         Catch ex As Exception
             _genFn.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " + System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
@@ -418,7 +409,7 @@ Partial Public Class BloodBank_BBLabResultView
 
             Dim labResultBLL As LabResultBLL = New LabResultBLL
             Dim iNoOfDays As Integer = labResultBLL.GetLabBackdaysParameter(Session("HoCode"))
-            txtFromDate.Value = DateTime.Now.AddDays(-(iNoOfDays)).ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)
+            txtFromDate.Value = DateTime.Now.AddDays(-iNoOfDays).ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)
 
             txtToDate.Value = DateTime.Now.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)
 

@@ -1,5 +1,0 @@
-Namespace Cylaza.Mediware.CAS.Domain
-    ' The page only creates it.
-    Public Class InvestigationBLL
-    End Class
-End Namespace
