@@ -281,14 +281,14 @@ Partial Public Class BloodBank_BBLabResultView
 
     Protected Sub RptTestStatusMainList_ItemCommand(source As Object, e As RepeaterCommandEventArgs) Handles RptTestStatusMainList.ItemCommand
 
-        For Each Items As RepeaterItem In RptTestStatusMainList.Items
-            Dim row As HtmlTableRow = CType(Items.FindControl("TrRow"), HtmlTableRow)
+        For Each item As RepeaterItem In RptTestStatusMainList.Items
+            Dim row As HtmlTableRow = CType(item.FindControl("TrRow"), HtmlTableRow)
             row.Style.Add("background-color", "rgba(243, 243, 243, 0.73)")
             row.Style.Add("font-weight", "normal")
         Next
 
         If e.CommandName = "FILL" Then
-            FillDetailRpeater(e.CommandArgument, CType(e.Item.FindControl("hidPtno"), HtmlInputHidden).Value, CType(e.Item.FindControl("hidBmno"), HtmlInputHidden).Value, "", "")
+            FillDetailRepeater(e.CommandArgument, CType(e.Item.FindControl("hidPtno"), HtmlInputHidden).Value, CType(e.Item.FindControl("hidBmno"), HtmlInputHidden).Value, "", "")
             hidBmcSlnoCommon.Value = e.CommandArgument
             Dim row As HtmlTableRow = CType(e.Item.FindControl("TrRow"), HtmlTableRow)
             row.Style.Add("background-color", "rgba(255, 214, 139, 0.91)")
@@ -298,7 +298,7 @@ Partial Public Class BloodBank_BBLabResultView
         End If
     End Sub
 
-    Private Sub FillDetailRpeater(ByVal BmcSlno As String, Optional ByVal pt_no As String = "", Optional ByVal bm_no As String = "", Optional ByVal MainPdCode As String = "", Optional ByVal SubPdCode As String = "")
+    Private Sub FillDetailRepeater(ByVal BmcSlno As String, Optional ByVal pt_no As String = "", Optional ByVal bm_no As String = "", Optional ByVal MainPdCode As String = "", Optional ByVal SubPdCode As String = "")
         Try
             Dim objrsBLL As LabResultBLL = New LabResultBLL
             Dim dt As DataTable = New DataTable
